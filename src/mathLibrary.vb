@@ -17,8 +17,9 @@ Namespace mathLibrary
     Public Class DoMathClass
         Implements DoMath
 
+        Private Const NamePattern As String = "[A-Za-z_]\w*"
         Private Shared ReadOnly tokenPattern As New Text.RegularExpressions.Regex(
-            "\s*(?:(?<number>(?:\d+\.?\d*|\.\d+)(?:[eE][+-]?\d+)?)|(?<name>[A-Za-z_]\w*)|(?<symbol>\S))")
+            "\s*(?:(?<number>(?:\d+\.?\d*|\.\d+)(?:[eE][+-]?\d+)?)|(?<name>" & NamePattern & ")|(?<symbol>\S))")
         ' Variable names are case-insensitive, as in Visual Basic.
         Private ReadOnly variables As New Dictionary(Of String, Double)(StringComparer.OrdinalIgnoreCase)
         Private tokens As List(Of Text.RegularExpressions.Match)
@@ -35,7 +36,7 @@ Namespace mathLibrary
             For Each line As String In code.Split(New Char() {ControlChars.Cr, ControlChars.Lf}, StringSplitOptions.RemoveEmptyEntries)
                 Dim parts() As String = line.Split(New Char() {"="c}, 2)
                 Dim name As String = parts(0).Trim()
-                If parts.Length < 2 OrElse Not Text.RegularExpressions.Regex.IsMatch(name, "^[A-Za-z_]\w*$") Then
+                If parts.Length < 2 OrElse Not Text.RegularExpressions.Regex.IsMatch(name, "^" & NamePattern & "$") Then
                     Throw New FormatException("Expected name = expression: " & line)
                 End If
                 variables(name) = Evaluate(parts(1))

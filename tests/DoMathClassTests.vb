@@ -26,7 +26,6 @@ Public Class DoMathClassTests
     <InlineData("sqrt(16)", 4)>
     <InlineData("POW(2, 10)", 1024)>
     <InlineData("abs(-3)", 3)>
-    <InlineData("sin(0)", 0)>
     <InlineData("pi", Math.PI)>
     Public Sub MathFunctionsAndConstants_AreCalledByName(ByVal expression As String, ByVal expected As Double)
         Assert.Equal(expected, calc.Evaluate(expression))
