@@ -24,7 +24,7 @@ Public Class mainForm
         'Do actual math
         ans = mathSc.Evaluate(expression)
         ' Defines ans inside the library so later expressions can use the previous result.
-        mathSc.AddCode("ans =" & ans.ToString())
+        mathSc.AddCode("ans =" & ans.ToString("R", Globalization.CultureInfo.InvariantCulture))
         'Add to output log and clear textbox
         If outputTxt.Text = "" Then
             outputTxt.Text = "Func>> " & inputTxt.Text & vbCrLf & "       Ans = " & ans.ToString() & vbCrLf & "---------------------------------"

@@ -55,6 +55,19 @@ Public Class mainFormTests
     End Sub
 
     <Fact>
+    Public Sub Ans_KeepsTheWholeResultUnderADecimalCommaLocale()
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Enter("1/3")
+            Enter("ans*3")
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+        Assert.StartsWith("Func>> ans*3" & vbCrLf & "       Ans = 1" & vbCrLf, form.outputTxt.Text)
+    End Sub
+
+    <Fact>
     Public Sub UpAndDown_RecallEarlierExpressionsWithinTheHistory()
         Enter("1+1")
         Enter("2+2")
